@@ -48,11 +48,11 @@ Module LuCamApi
 		Dim gainBlue As Single ' White balance digital gain, for the blue channel
 		Dim gainGrn1 As Single ' Green channel digital gain (For Color cameras)
 		Dim gainGrn2 As Single ' Second green channel digital gain (For Color cameras)
-		Dim useStrobe As Integer ' Use strobe upon snapshot
+		Dim strobeFlags As Integer ' Use strobe upon snapshot
 		Dim strobeDelay As Single ' Strobe firing delay from frame start, in milliseconds
 		Dim useHwTrigger As Integer ' Use hardware trigger
 		Dim timeout As Single ' Snapshot timeout, in milliseconds
-		Dim format_Renamed As LUCAM_FRAME_FORMAT ' Optional Region of Interest and subsampling definition
+		Dim format As LUCAM_FRAME_FORMAT ' Optional Region of Interest and subsampling definition
 		''' <summary>
 		''' Takes LUCAM_SHUTTER_TYPE_GLOBAL (0) or LUCAM_SHUTTER_TYPE_ROLLING (1).
 		''' </summary>
@@ -344,7 +344,7 @@ Module LuCamApi
 	
 	
 	'LucamConvertFrameToRgb24
-	Declare Function LucamConvertFrameToRgb24 Lib "lucamapi.dll" (ByVal hCamera As Integer, ByRef pDest As Byte, ByRef pSrc As Byte, ByVal width As Integer, ByVal height As Integer, ByVal pixelFormat As Integer, ByRef pParams As LUCAM_CONVERSION) As Integer
+	Declare Function LucamConvertFrameToRgb24 Lib "lucamapi.dll" (ByVal hCamera As Integer, ByVal pDest() As Byte, ByVal pSrc() As Byte, ByVal width As Integer, ByVal height As Integer, ByVal pixelFormat As Integer, ByRef pParams As LUCAM_CONVERSION) As Integer
 	
 	
 	Declare Function LucamConvertFrameToGreyscale8 Lib "lucamapi.dll" (ByVal hCamera As Integer, ByRef pDest As Byte, ByRef pSrc As Byte, ByVal width As Integer, ByVal height As Integer, ByVal pixelFormat As Integer, ByRef pParams As LUCAM_CONVERSION) As Integer
@@ -354,29 +354,18 @@ Module LuCamApi
 	Declare Function LucamConvertFrameToGreyscale16 Lib "lucamapi.dll" (ByVal hCamera As Integer, ByRef pDest As Short, ByRef pSrc As Short, ByVal width As Integer, ByVal height As Integer, ByVal pixelFormat As Integer, ByRef pParams As LUCAM_CONVERSION) As Integer
 	''' <summary>
 	''' pData must have room for one frame in the size and pixel format given by
-	''' Snapshot.format_Renamed.
+	''' Snapshot.format.
 	''' </summary>
 	Declare Function LucamTakeSnapshot Lib "lucamapi.dll" (ByVal hCamera As Integer, ByRef Snapshot As LUCAM_SNAPSHOT, ByRef pData As Byte) As Integer
 	
-	Declare Function LucamAddRgbPreviewCallback Lib "lucamapi.dll" (ByVal hCamera As Integer, ByVal RgbVideoFilter As Integer, ByVal pContext As Integer, ByVal rgbPixelFormat As Integer) As Integer
+	Declare Function LucamAddRgbPreviewCallback Lib "lucamapi.dll" (ByVal hCamera As Integer, ByVal RgbVideoFilter As CallbackDelegate, ByVal pContext As Integer, ByVal rgbPixelFormat As Integer) As Integer
 	''' <summary>
 	''' CallbackID is the value returned by LucamAddRgbPreviewCallback.
 	''' </summary>
 	Declare Function LucamRemoveRgbPreviewCallback Lib "lucamapi.dll" (ByVal hCamera As Integer, ByVal CallbackID As Integer) As Integer
-	'See the LucamAddRgbPreviewCallback called
-	Public FrameFormat As LUCAM_FRAME_FORMAT
-	Public ConvertedFrame() As Byte
-	Public FrameCount As Integer
-	''' <summary>
-	''' Only counts calls. FrameCount is never reset here, and the frame data and context are not
-	''' read.
-	''' </summary>
-	Public Sub PreviewCallback(ByRef pContext As Integer, ByRef pData As Integer, ByVal dataLength As Integer, ByVal unused As Integer)
-		FrameCount = FrameCount + 1
-	End Sub
 	'Synchronous Snapshot Functions
-	Declare Function LucamEnableSynchronousSnapshots Lib "lucamapi.dll" (ByVal numberOfCameras As Integer, ByRef phCameras As Integer, ByRef ppSettings As Integer) As Integer
-	Declare Function LucamTakeSynchronousSnapshots Lib "lucamapi.dll" (ByVal syncSnapsHandle As Integer, ByRef ppBuffers As Integer) As Integer
+	Declare Function LucamEnableSynchronousSnapshots Lib "lucamapi.dll" (ByVal numberOfCameras As Integer, ByVal phCameras() As Integer, ByVal ppSettings() As IntPtr) As Integer
+	Declare Function LucamTakeSynchronousSnapshots Lib "lucamapi.dll" (ByVal syncSnapsHandle As Integer, ByVal ppBuffers() As IntPtr) As Integer
 	Declare Function LucamDisableSynchronousSnapshots Lib "lucamapi.dll" (ByVal syncSnapsHandle As Integer) As Integer
 	
 	''' <summary>
@@ -390,9 +379,9 @@ Module LuCamApi
 	Declare Function LucamGetLastError Lib "lucamapi.dll" () As Integer
 	
 	''' <summary>
-	''' Bits takes the first byte of the pixel buffer, which must hold NumScans rows. Each row is
+	''' Bits takes the pixel buffer, which must hold NumScans rows. Each row is
 	''' padded to a multiple of 4 bytes, so 641 pixels at 24 bits per pixel need 1923 bytes, padded
 	''' to 1924.
 	''' </summary>
-	Declare Function SetDIBitsToDevice Lib "gdi32" (ByVal hDC As Integer, ByVal x As Integer, ByVal y As Integer, ByVal dx As Integer, ByVal dy As Integer, ByVal SrcX As Integer, ByVal SrcY As Integer, ByVal Scan As Integer, ByVal NumScans As Integer, ByRef Bits As Byte, ByRef BitsInfo As BITMAPINFOHEADER, ByVal wUsage As Integer) As Integer
+	Declare Function SetDIBitsToDevice Lib "gdi32" (ByVal hDC As Integer, ByVal x As Integer, ByVal y As Integer, ByVal dx As Integer, ByVal dy As Integer, ByVal SrcX As Integer, ByVal SrcY As Integer, ByVal Scan As Integer, ByVal NumScans As Integer, ByVal Bits() As Byte, ByRef BitsInfo As BITMAPINFOHEADER, ByVal wUsage As Integer) As Integer
 End Module
