@@ -220,7 +220,7 @@ static int snapshot_settings(CAMERA *c, const LUCAM_SNAPSHOT *snap, FRAME_SETTIN
     s->exposure = snap->exposure;
     s->gain = snap->gain;
     s->flipping = (int)prop(c, PROP_FLIPPING);
-    s->frameNumber = c->frameNumber++;
+    s->frameNumber = 0; /* a snapshot is a still frame */
     return 1;
 }
 
@@ -628,6 +628,8 @@ int SetDIBitsToDevice(void *hdc, int x, int y, int dx, int dy, int srcX, int src
     typedef int (*CREATE)(int, int, int, int, uint8_t *, void **);
     typedef int (*DRAW)(void *, void *, int, int, int, int, int, int, int);
     typedef int (*DISPOSE)(void *);
+    typedef int (*RELEASE_DC)(void *, void *);
+    typedef int (*GET_DC)(void *, void **);
     (void)startScan; (void)usage;
     if (!hdc || !bits || !info || info->biBitCount != 24) return 0;
     void *gdiplus = dlopen("libgdiplus.so.0", RTLD_LAZY);
@@ -635,21 +637,30 @@ int SetDIBitsToDevice(void *hdc, int x, int y, int dx, int dy, int srcX, int src
     CREATE create = (CREATE)dlsym(gdiplus, "GdipCreateBitmapFromScan0");
     DRAW draw = (DRAW)dlsym(gdiplus, "GdipDrawImagePointRectI");
     DISPOSE dispose = (DISPOSE)dlsym(gdiplus, "GdipDisposeImage");
+    RELEASE_DC releaseDC = (RELEASE_DC)dlsym(gdiplus, "GdipReleaseDC");
+    GET_DC getDC = (GET_DC)dlsym(gdiplus, "GdipGetDC");
     int width = info->biWidth, height = info->biHeight < 0 ? -info->biHeight : info->biHeight;
     int stride = (width * 3 + 3) & ~3;
-    uint8_t *first = bits;
-    if (info->biHeight > 0) { /* bottom-up: the first row in memory is the lowest */
-        first = bits + (size_t)stride * (height - 1);
-        stride = -stride;
+    /* libgdiplus draws 32-bit pixels: copy the DIB into a top-down ARGB buffer. */
+    uint32_t *argb = malloc((size_t)width * height * 4);
+    for (int row = 0; row < height; row++) {
+        const uint8_t *src = bits + (size_t)stride * (info->biHeight > 0 ? height - 1 - row : row);
+        for (int col = 0; col < width; col++)
+            argb[row * width + col] = 0xFF000000u | src[col * 3 + 2] << 16 | src[col * 3 + 1] << 8 | src[col * 3];
     }
     void *bitmap = NULL;
     int drawn = 0;
-    if (create && draw && dispose &&
-        create(width, height, stride, 0x21808 /* 24bppRGB */, first, &bitmap) == 0) {
+    if (create && draw && dispose && releaseDC && getDC &&
+        create(width, height, width * 4, 0x26200A /* 32bppARGB */, (uint8_t *)argb, &bitmap) == 0) {
+        /* The Graphics refuses drawing while its HDC is out: take it back for the call. */
+        void *dc = hdc;
+        releaseDC(hdc, dc);
         if (draw(hdc, bitmap, x, y, srcX, srcY, dx, dy, 2 /* UnitPixel */) == 0)
             drawn = numScans;
         dispose(bitmap);
+        getDC(hdc, &dc);
     }
+    free(argb);
     dlclose(gdiplus);
     return drawn;
 }
