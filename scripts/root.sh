@@ -10,8 +10,14 @@ case $(uname -m) in
   aarch64|arm*) ARCH=armhf ;;
   *) echo "no 32-bit Debian architecture for $(uname -m)" >&2; exit 1 ;;
 esac
-PACKAGES=mono-runtime,libmono-system-windows-forms4.0-cil,libgdiplus,gcc,libc6-dev
+PACKAGES=mono-runtime,libmono-system-windows-forms4.0-cil,libgdiplus,gcc,libc6-dev,libmono-system-xml-linq4.0-cil,mono-devel
 
+if [ -e "$ROOT/.ready" ] && [ "$(cat "$ROOT/.ready")" != "$PACKAGES" ]; then
+  mount -t proc proc "$ROOT/proc"
+  chroot "$ROOT" sh -c "dpkg --configure -a; apt-get install -y -q --no-install-recommends $(echo $PACKAGES | tr , ' ')" &&
+    echo "$PACKAGES" > "$ROOT/.ready"
+  umount "$ROOT/proc"
+fi
 if [ ! -e "$ROOT/.ready" ]; then
   command -v debootstrap >/dev/null || { apt-get update -q && apt-get install -y -q debootstrap; }
   # The mirror and suite are read from this machine's own apt sources.
@@ -24,7 +30,7 @@ if [ ! -e "$ROOT/.ready" ]; then
   # Visual Basic's run-time for Mono comes from this machine's Mono gac.
   mkdir -p "$ROOT/usr/lib/mono/gac"
   cp -r /usr/lib/mono/gac/Microsoft.VisualBasic "$ROOT/usr/lib/mono/gac/"
-  touch "$ROOT/.ready"
+  echo "$PACKAGES" > "$ROOT/.ready"
 fi
 [ $# -gt 0 ] || exit 0
 

@@ -12,10 +12,10 @@ scripts/root.sh sh -c '
   for t in "$@"; do
     mono /opt/xunit/xunit.console.exe "$t" -parallel none -noshadow > /tmp/xunit.log 2>&1 || status=1
     cat /tmp/xunit.log
-    line=$(grep -E "^ *Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" /tmp/xunit.log | tail -1)
+    line=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" /tmp/xunit.log | tail -1)
     [ -n "$line" ] || { echo "no test summary for $t"; status=1; }
     total=$(echo "$line" | sed -E "s/.*Total: ([0-9]+).*/\1/"); bad=$(echo "$line" | sed -E "s/.*Errors: ([0-9]+), Failed: ([0-9]+).*/\1+\2/")
-    passed=$((passed + total - (bad))); failed=$((failed + bad))
+    passed=$((passed + total - ($bad))); failed=$((failed + $bad))
   done
   echo "Tests: $passed passed, $failed failed"
   exit $status' sh $TESTS
