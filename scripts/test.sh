@@ -10,7 +10,7 @@ TESTS=$(ls -d */tests/bin/Debug/*.Tests.dll)
 scripts/root.sh sh -c '
   passed=0; failed=0; status=0
   for t in "$@"; do
-    mono /opt/xunit/xunit.console.exe "$t" -parallel none -noshadow > /tmp/xunit.log 2>&1 || status=1
+    timeout 900 mono /opt/xunit/xunit.console.exe "$t" -parallel none -noshadow > /tmp/xunit.log 2>&1 || status=1
     cat /tmp/xunit.log
     line=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" /tmp/xunit.log | tail -1)
     [ -n "$line" ] || { echo "no test summary for $t"; status=1; }
