@@ -203,6 +203,8 @@ namespace LUCAMAPICOMLib
             public IntPtr Context;
         }
         private readonly Dictionary<string, Registration> registrations = new Dictionary<string, Registration>();
+        // SaveImage's own errors: an argument it can't take, and a file it can't write.
+        private const int InvalidArgument = 6, FileError = 7;
         private int saveError;
 
         public int GetLastError()
@@ -398,7 +400,7 @@ namespace LUCAMAPICOMLib
             if (bytes == 0 || width <= 0 || height <= 0 || path == null ||
                 !formats.TryGetValue(Path.GetExtension(path).ToLowerInvariant(), out format))
             {
-                saveError = 6;
+                saveError = InvalidArgument;
                 return false;
             }
             try
@@ -420,7 +422,7 @@ namespace LUCAMAPICOMLib
             }
             catch (Exception)
             {
-                saveError = 8;
+                saveError = FileError;
                 return false;
             }
         }
