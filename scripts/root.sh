@@ -40,6 +40,7 @@ cleanup() {
   [ -n "$XVFB_PID" ] && kill $XVFB_PID 2>/dev/null || true
 }
 trap cleanup EXIT
+trap "exit 143" TERM INT
 bind() { mkdir -p "$ROOT$2"; mount $1 "$ROOT$2"; MOUNTS+=("$ROOT$2"); }
 mountpoint -q "$ROOT/proc" || { mkdir -p "$ROOT/proc"; mount -t proc proc "$ROOT/proc"; MOUNTS+=("$ROOT/proc"); }
 mountpoint -q "$ROOT$TOP" || bind "--bind $TOP" "$TOP"
