@@ -22,6 +22,8 @@
 #define PF_8 0
 #define PF_16 1
 #define PF_24 2
+#define PROP_EXPOSURE 20
+#define PROP_GAIN 40
 #define PROP_FLIPPING 66
 
 /* Last-error codes of this stand-in. */
@@ -92,8 +94,8 @@ static const PROPERTY_RANGE RANGES[] = {
     {2, -180, 180, 0},      /* hue */
     {3, 0, 10, 1},          /* saturation */
     {5, 0.1f, 10, 1},       /* gamma */
-    {20, 0.01f, 500, 10},   /* exposure, ms */
-    {40, 0.25f, 8, 1},      /* global gain */
+    {PROP_EXPOSURE, 0.01f, 500, 10}, /* ms */
+    {PROP_GAIN, 0.25f, 8, 1},  /* global gain */
     {41, 0.25f, 8, 1},      /* red gain */
     {42, 0.25f, 8, 1},      /* blue gain */
     {43, 0.25f, 8, 1},      /* green 1 gain */
@@ -206,8 +208,8 @@ static float prop(CAMERA *c, int id)
 static void settings_of(CAMERA *c, FRAME_SETTINGS *s)
 {
     s->format = c->format;
-    s->exposure = prop(c, 20);
-    s->gain = prop(c, 40);
+    s->exposure = prop(c, PROP_EXPOSURE);
+    s->gain = prop(c, PROP_GAIN);
     s->flipping = (int)prop(c, PROP_FLIPPING);
     s->frameNumber = c->frameNumber;
 }
@@ -224,13 +226,16 @@ static int snapshot_settings(CAMERA *c, const LUCAM_SNAPSHOT *snap, FRAME_SETTIN
     return 1;
 }
 
-static void call_frame_callbacks(CALLBACK *list, uint8_t *data, unsigned length)
+/* Calls each registered callback with the frame; an RGB preview callback also gets 0. */
+static void call_callbacks(CALLBACK *list, uint8_t *data, unsigned length, int rgb)
 {
     for (int i = 0; i < MAX_CALLBACKS; i++) {
         pthread_mutex_lock(&lock);
         CALLBACK cb = list[i];
         pthread_mutex_unlock(&lock);
-        if (cb.function)
+        if (cb.function && rgb)
+            ((RGB_CALLBACK)cb.function)(cb.context, data, length, 0);
+        else if (cb.function)
             ((FRAME_CALLBACK)cb.function)(cb.context, data, length);
     }
 }
@@ -268,15 +273,9 @@ static void *stream_thread(void *arg)
             rgb = realloc(rgb, capacity * 3);
         }
         make_frame(&s, raw);
-        call_frame_callbacks(c->streamCallbacks, raw, bytes);
+        call_callbacks(c->streamCallbacks, raw, bytes, 0);
         grey_to_bgr(raw, s.format.pixelFormat, pixels, rgb, 1);
-        for (int i = 0; i < MAX_CALLBACKS; i++) {
-            pthread_mutex_lock(&lock);
-            CALLBACK cb = c->rgbCallbacks[i];
-            pthread_mutex_unlock(&lock);
-            if (cb.function)
-                ((RGB_CALLBACK)cb.function)(cb.context, rgb, (unsigned)pixels * 3, 0);
-        }
+        call_callbacks(c->rgbCallbacks, rgb, (unsigned)pixels * 3, 1);
         usleep((useconds_t)(1000000.0f / rate));
     }
     free(raw);
@@ -508,7 +507,7 @@ int LucamTakeSnapshot(int handle, const LUCAM_SNAPSHOT *snapshot, uint8_t *data)
     if (!snapshot || !data) return fail(ERR_INVALID_ARGUMENT);
     if (!snapshot_settings(c, snapshot, &s)) return 0;
     make_frame(&s, data);
-    call_frame_callbacks(c->snapCallbacks, data, frame_bytes(&s.format));
+    call_callbacks(c->snapCallbacks, data, frame_bytes(&s.format), 0);
     return 1;
 }
 
