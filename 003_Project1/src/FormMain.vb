@@ -58,6 +58,8 @@ Friend Class FormMain
 		If g_bConnected Then 'If we have a camera connected
 			If g_lHandle <> 0 Then
 				If g_bPreviewing Then
+					' The stream is stopped before the camera is closed.
+					CommandPreview_Click(CommandPreview, New System.EventArgs())
 				End If
 				g_lRet = LuCamApi.LucamCameraClose(g_lHandle)
 				If g_lRet <> 1 Then
@@ -131,6 +133,7 @@ Friend Class FormMain
 				CheckFlipVertical.Enabled = False
 			Else
 				szError = "Could not stop stream video. Error " & Str(LuCamApi.LucamGetLastError())
+				MsgBox(szError)
 			End If
 		Else
 			' Starting preview first pushes the box values to the camera. Preview is off at this
@@ -144,6 +147,7 @@ Friend Class FormMain
 				CheckFlipVertical.Enabled = True
 			Else
 				szError = "Could not stream video. Error " & Str(LuCamApi.LucamGetLastError())
+				MsgBox(szError)
 			End If
 		End If
 	End Sub

@@ -92,6 +92,19 @@ Public Class FormMainTests
     End Sub
 
     <Fact>
+    Public Sub DisconnectWhilePreviewingStopsThePreviewFirst()
+        form.CommandConnect.PerformClick()
+        form.CommandPreview.PerformClick()
+        Assert.Empty(Answer(AddressOf form.CommandConnect.PerformClick))
+        Assert.Equal("Preview", form.CommandPreview.Text)
+        Assert.False(form.CheckFlipHorizontal.Enabled)
+
+        form.CommandConnect.PerformClick()
+        form.CommandPreview.PerformClick()
+        Assert.Equal("Stop", form.CommandPreview.Text)
+    End Sub
+
+    <Fact>
     Public Sub BothFlipBoxesMirrorTheFramesBothWays()
         form.CommandConnect.PerformClick()
         form.TextCamWidth.Text = "1280"
