@@ -171,7 +171,14 @@ namespace SyncSnapsCS
 				frameData[0] = streamingLum[0];
 				frameData[1] = iFrameCount[0];
 
-				this.Invoke(updatePreviewLum, frameData);
+				// The form may close between the check above and this call.
+				try
+				{
+					this.Invoke(updatePreviewLum, frameData);
+				}
+				catch (InvalidOperationException)
+				{
+				}
 			}
 		}
 		public void UpdatePreviewLumB(Object state)
@@ -186,7 +193,13 @@ namespace SyncSnapsCS
 
 				frameData[0] = streamingLum[1];
 				frameData[1] = iFrameCount[1];
-				this.Invoke(updatePreviewLum, frameData);
+				try
+				{
+					this.Invoke(updatePreviewLum, frameData);
+				}
+				catch (InvalidOperationException)
+				{
+				}
 			}
 		}
 		public void UpdateSnapshotLumA(long lum)
@@ -1336,16 +1349,13 @@ namespace SyncSnapsCS
 				if (this.Connected[iOtherIndex] == true)
 				{
 					// When the other camera is already open, the two camera numbers must differ.
-					// If they match, this returns before anything is opened.
-					if (Convert.ToInt32(this.textBoxCameraA.Text) == Convert.ToInt32(this.textBoxCameraB.Text))
+					// If they match, this returns before anything is opened. A number that does
+					// not parse is left to the open below, which reports it.
+					if (int.TryParse(this.textBoxCameraA.Text, out int numberA) && int.TryParse(this.textBoxCameraB.Text, out int numberB) && numberA == numberB)
 					{
 						MessageBox.Show("Already connected to this camera through other Camera options. Try a different camera number.");
 						return;
 					}
-					// Sync buttons turn on only when this is the second camera to connect. Any
-					// disconnect turns them both off.
-					this.buttonSyncSnapsA.Enabled = true;
-					this.buttonSyncSnapsB.Enabled = true;
 				}
 
 				//Open the camera
@@ -1455,6 +1465,13 @@ namespace SyncSnapsCS
 					// The text boxes are filled from the camera right after connecting, so a later
 					// Update sends valid values.
 					CameraRefresh(isCameraA);
+					// Sync buttons turn on only when this is the second camera to connect. Any
+					// disconnect turns them both off.
+					if (this.Connected[iOtherIndex] == true)
+					{
+						this.buttonSyncSnapsA.Enabled = true;
+						this.buttonSyncSnapsB.Enabled = true;
+					}
 				}
 				else
 				{
@@ -1464,6 +1481,11 @@ namespace SyncSnapsCS
 			}
 			else
 			{
+				// Preview is stopped and its callbacks removed before the camera closes.
+				if (this.Previewing[iCameraIndex] == true)
+				{
+					CameraPreview(isCameraA);
+				}
 				try
 				{
 					LucamCamera.CameraClose(hCamera[iCameraIndex]);
@@ -1585,11 +1607,13 @@ namespace SyncSnapsCS
 				// add the callback to monitor the luminance of the streaming video
 				this.iStreamingCallbackId[iCameraInd] = LucamCamera.AddStreamingCallback(hCamera[iCameraInd], this.streamingCallback[iCameraInd], ref contextStreamC);
 
-				// The callbacks are added before streaming starts. If the start fails, this
-				// returns with them still registered and Previewing still false.
+				// The callbacks are added before streaming starts. If the start fails, they are
+				// removed again and Previewing stays false.
 				if (!LucamCamera.StreamVideoControl(hCamera[iCameraInd], LUCAM_STREAMING_MODE.START_DISPLAY, 0))
 				{
 					MessageBox.Show("Unable to start preview.");
+					LucamCamera.RemoveRgbPreviewCallback(hCamera[iCameraInd], iRGBPreviewCallbackId[iCameraInd]);
+					LucamCamera.RemoveStreamingCallback(hCamera[iCameraInd], iStreamingCallbackId[iCameraInd]);
 					return;
 				}
 				this.Previewing[iCameraInd]=true;
@@ -1873,13 +1897,13 @@ namespace SyncSnapsCS
 			}
 			// A very high rate is requested. The value saved by CameraRefresh is not reused here.
 			FrameRate[iCameraInd]=1e6f;
-			// A failed set is followed by a refresh, which reloads the camera's current values
-			// into the text boxes. The later SetProperty calls still use the values parsed from
-			// the GUI.
-			if (!LucamCamera.SetFormat(this.hCamera[iCameraInd], ref this.FrameFormat[iCameraInd], this.FrameRate[iCameraInd]))
+			// A refused format is reloaded from the camera once the properties parsed from the
+			// GUI are set, so the refresh does not overwrite them. A failed property set is
+			// followed by a refresh, which reloads the camera's current values into the text boxes.
+			bool formatRefused = !LucamCamera.SetFormat(this.hCamera[iCameraInd], ref this.FrameFormat[iCameraInd], this.FrameRate[iCameraInd]);
+			if (formatRefused)
 			{
 				MessageBox.Show("Unable to set frame format. Updating to old format");
-				CameraRefresh(isCameraA);
 			}
 			if(!LucamCamera.SetProperty(hCamera[iCameraInd], LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, Exposure[iCameraInd], 0))
 			{
@@ -1914,6 +1938,10 @@ namespace SyncSnapsCS
 			if(!LucamCamera.SetProperty(hCamera[iCameraInd], LUCAM_PROPERTY.LUCAM_PROP_SATURATION, Saturation[iCameraInd], 0))
 			{
 				MessageBox.Show("Unable to set new Saturation. Reseting to old values.");
+				CameraRefresh(isCameraA);
+			}
+			if (formatRefused)
+			{
 				CameraRefresh(isCameraA);
 			}
 
@@ -1958,8 +1986,12 @@ namespace SyncSnapsCS
 			// field, so a later call overwrites it.
 			contextSnapC = Convert.ToInt32(isCameraA);
 			LuCamSnapshotCallback snapshotCallback = new LuCamSnapshotCallback(this);
-			// The callback id is stored so Dispose can remove it. Each snapshot adds a new
-			// callback, and only the latest id is kept.
+			// The callback id is stored so Dispose can remove it. The previous snapshot's
+			// callback is removed first, so each camera keeps one.
+			if (this.iSnapshotCallbackId[iCameraInd] >= 0)
+			{
+				LucamCamera.RemoveSnapshotCallback(this.hCamera[iCameraInd], this.iSnapshotCallbackId[iCameraInd]);
+			}
 			this.iSnapshotCallbackId[iCameraInd] = LucamCamera.AddSnapshotCallback(this.hCamera[iCameraInd], snapshotCallback, ref contextSnapC);
 			this.LucamSnapshot[iCameraInd].bufferLastFrame = 0;
 			this.LucamSnapshot[iCameraInd].exposure = this.Exposure[iCameraInd];
@@ -2056,11 +2088,13 @@ namespace SyncSnapsCS
 				if (!this.LucamCamera.ConvertFrameToRgb24(this.hCamera[iCameraInd], this.RgbFrame[iCameraInd].ToInt32(), this.FrameBuffer[iCameraInd].ToInt32(), this.FrameFormat[iCameraInd].width, this.FrameFormat[iCameraInd].height, this.FrameFormat[iCameraInd].pixelFormat, ref conversion))
 				{
 					MessageBox.Show("Unable to convert the frame to RGB.");
+					saveDialog.Dispose();
 					return;
 				}
 				if (!this.LucamCamera.SaveImage(this.FrameFormat[iCameraInd].width, this.FrameFormat[iCameraInd].height, LUCAM_PIXEL_FORMAT.PIXEL_FORMAT_RGB24, this.RgbFrame[iCameraInd].ToInt32(), saveDialog.FileName))
 				{
 					MessageBox.Show("Unable to save the file.");
+					saveDialog.Dispose();
 					return;
 				}
                 else
@@ -2071,11 +2105,13 @@ namespace SyncSnapsCS
 				if (!this.LucamCamera.ConvertFrameToRgb48(this.hCamera[iCameraInd], this.RgbFrame[iCameraInd].ToInt32(), this.FrameBuffer[iCameraInd].ToInt32(), this.FrameFormat[iCameraInd].width, this.FrameFormat[iCameraInd].height, this.FrameFormat[iCameraInd].pixelFormat, ref conversion))
 				{
 					MessageBox.Show("Unable to convert the frame to RGB.");
+					saveDialog.Dispose();
 					return;
 				}
 				if (!this.LucamCamera.SaveImage(this.FrameFormat[iCameraInd].width, this.FrameFormat[iCameraInd].height, LUCAM_PIXEL_FORMAT.PIXEL_FORMAT_RGB48, this.RgbFrame[iCameraInd].ToInt32(), saveDialog.FileName))
 				{
 					MessageBox.Show("Unable to save the file.");
+					saveDialog.Dispose();
 					return;
 				}
                 else
@@ -2187,6 +2223,7 @@ namespace SyncSnapsCS
 				Marshal.FreeHGlobal(hFrame[1]);
 				Marshal.FreeHGlobal(hFrameRgb);
 				MessageBox.Show("Failed to take synchronous snapshots.");
+				LucamCamera.DisableSynchronousSnapshots(SyncSnapshotId);
 				return;
 			}
 			// Disable (close) the synchronous snapshot mode.
@@ -2206,6 +2243,7 @@ namespace SyncSnapsCS
 				if (!LucamCamera.ConvertFrameToRgb24(hCamera[j], hFrameRgb.ToInt32(), pFrameBuffers[j], FrameFormat[j].width, FrameFormat[j].height, FrameFormat[j].pixelFormat, ref conversion))
 				{
 					MessageBox.Show("Cannot convert snapshot one to RGB24");
+					continue;
 				}		
 				// The names are fixed and relative to the current directory, so each sync run
 				// overwrites snapshot0.bmp and snapshot1.bmp.
