@@ -30,7 +30,7 @@ Public Class frmMain
             If (apiObj.NumCameras() > 0) Then
                 ' The first camera is opened only when at least one is counted.
                 camHandle = apiObj.CameraOpen(1)
-                isCameraOpened = True
+                isCameraOpened = (camHandle <> 0)
             Else
                 MsgBox("There are no cameras attached to the computer.")
             End If
@@ -126,6 +126,8 @@ Public Class frmMain
             Dim frameBuffer As IntPtr
             Dim frameRgb24Buffer As IntPtr
             Dim conversionParams As LUCAMAPICOMLib.LUCAM_CONVERSION_COM
+            Dim refFormat As LUCAMAPICOMLib.LUCAM_FRAME_FORMAT_COM
+            Dim refRate As Single
 
             ' The capture is abandoned before any buffer is allocated if the resolution is
             ' unknown.
@@ -133,13 +135,19 @@ Public Class frmMain
                 MsgBox("Error getting resolution!")
                 Return
             End If
+            apiObj.GetFormat(camHandle, refFormat, refRate)
 
-            ' The raw frame is later converted as LUCAM_PF_8, so one byte per pixel is allocated.
+            ' The raw frame is converted in the camera's pixel format: two bytes per pixel for
+            ' LUCAM_PF_16, else one.
             bufferSize = lucamWidth * lucamHeight * 1
             filePath = txtPath.Text
 
 
-            frameBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(bufferSize)
+            If refFormat.pixelFormat = LUCAMAPICOMLib.LUCAM_PIXEL_FORMAT.LUCAM_PF_16 Then
+                frameBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(bufferSize * 2)
+            Else
+                frameBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(bufferSize)
+            End If
             ' The RGB24 buffer holds three bytes for each raw pixel.
             frameRgb24Buffer = Runtime.InteropServices.Marshal.AllocHGlobal(bufferSize * 3)
 
@@ -150,15 +158,21 @@ Public Class frmMain
             If apiObj.TakeVideo(camHandle, 1, frameBuffer.ToInt32) = False Then
                 Dim err As Integer
                 err = apiObj.GetLastError
+                Runtime.InteropServices.Marshal.FreeHGlobal(frameBuffer)
+                Runtime.InteropServices.Marshal.FreeHGlobal(frameRgb24Buffer)
                 MsgBox("Take failed:" + err.ToString)
+                Return
             End If
 
             'Make sure the image is in RGB 24 for saving to bmp.
-            If apiObj.ConvertFrameToRgb24(camHandle, frameRgb24Buffer.ToInt32, frameBuffer.ToInt32, lucamWidth, lucamHeight, LUCAMAPICOMLib.LUCAM_PIXEL_FORMAT.LUCAM_PF_8, conversionParams) = False Then
+            If apiObj.ConvertFrameToRgb24(camHandle, frameRgb24Buffer.ToInt32, frameBuffer.ToInt32, lucamWidth, lucamHeight, refFormat.pixelFormat, conversionParams) = False Then
                 'Could not convert the frome to RGB24
                 Dim err As Integer
                 err = apiObj.GetLastError
+                Runtime.InteropServices.Marshal.FreeHGlobal(frameBuffer)
+                Runtime.InteropServices.Marshal.FreeHGlobal(frameRgb24Buffer)
                 MsgBox("Error converting frame to rgb 24. LucamError: " + err.ToString)
+                Return
             End If
 
             'Save to file using Lucam API in 24 bit. The destination file saved to disk is a 24 bit bitmap.
@@ -170,8 +184,8 @@ Public Class frmMain
                 MsgBox("Capture done. Image was save to disk: " + filePath)
             End If
 
-            ' The failure branches above do not return, so these frees run after every capture
-            ' attempt.
+            ' A failed take or conversion frees both buffers and returns above; a failed save
+            ' comes on to these frees.
             Runtime.InteropServices.Marshal.FreeHGlobal(frameBuffer)
             Runtime.InteropServices.Marshal.FreeHGlobal(frameRgb24Buffer)
         Else

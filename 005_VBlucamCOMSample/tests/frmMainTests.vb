@@ -106,6 +106,28 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
+    Public Sub TakeImageOfA16BitFrameSavesTheSamePictureAsAn8BitOne()
+        Dim paths As New List(Of String)
+        For Each pixelFormat In {LUCAM_PIXEL_FORMAT.LUCAM_PF_16, LUCAM_PIXEL_FORMAT.LUCAM_PF_8}
+            ' Opened again, the camera's video starts again from its first frame.
+            Dim handle As Integer = Open()
+            Dim format As LUCAM_FRAME_FORMAT_COM
+            format.width = 32 : format.height = 24 : format.pixelFormat = pixelFormat
+            format.subSample_binning_X = 1 : format.subSample_binning_Y = 1
+            Assert.True(camera.SetFormat(handle, format, 15))
+            paths.Add(IO.Path.Combine(IO.Path.GetTempPath(), "takeimage" & paths.Count & ".bmp"))
+            form.txtPath.Text = paths.Last()
+            Assert.Equal({"Capture done. Image was save to disk: " & paths.Last()}, Answer(AddressOf form.cmdTakeImage.PerformClick))
+            form.cmdCloseCamera.PerformClick()
+        Next
+        Using image16 As New Bitmap(paths(0)), image8 As New Bitmap(paths(1))
+            For Each point In {New Point(0, 0), New Point(1, 0), New Point(2, 0), New Point(17, 9), New Point(31, 23)}
+                Assert.Equal(image8.GetPixel(point.X, point.Y), image16.GetPixel(point.X, point.Y))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TakeSnapshotSavesTheCamerasSnapshot()
         Dim handle As Integer = Open()
         camera.SetProperty(handle, LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, 5, 0)
