@@ -98,26 +98,30 @@ Partial Friend Class DialogCaptured
         Dim gg As Graphics = Me.CreateGraphics()
         Dim myArgs As IntPtr = gg.GetHdc()
         Dim BmpHead As LuCamApi.BITMAPINFOHEADER
+        Try
 
-        BmpHead.biBitCount = 24  ' Set the color depth
-        BmpHead.biClrImportant = 0
-        BmpHead.biClrUsed = 0
-        BmpHead.biCompression = 0
-        BmpHead.biHeight = FrameFormat.height
-        BmpHead.biPlanes = 1
-        BmpHead.biSize = 40
-        BmpHead.biSizeImage = FrameFormat.width * FrameFormat.height * 3 'set this only for rgb24
-        BmpHead.biWidth = FrameFormat.width
-        BmpHead.biXPelsPerMeter = 0
-        BmpHead.biYPelsPerMeter = 0
+            BmpHead.biBitCount = 24  ' Set the color depth
+            BmpHead.biClrImportant = 0
+            BmpHead.biClrUsed = 0
+            BmpHead.biCompression = 0
+            BmpHead.biHeight = FrameFormat.height
+            BmpHead.biPlanes = 1
+            BmpHead.biSize = 40
+            BmpHead.biSizeImage = FrameFormat.width * FrameFormat.height * 3 'set this only for rgb24
+            BmpHead.biWidth = FrameFormat.width
+            BmpHead.biXPelsPerMeter = 0
+            BmpHead.biYPelsPerMeter = 0
 
-        Ret = LuCamApi.SetDIBitsToDevice(myArgs, 0, 0, FrameFormat.width, FrameFormat.height, 0, 0, 0, FrameFormat.height, Globals_Renamed.BitmapFrame, BmpHead, 0)
+            Ret = LuCamApi.SetDIBitsToDevice(myArgs, 0, 0, FrameFormat.width, FrameFormat.height, 0, 0, 0, FrameFormat.height, Globals_Renamed.BitmapFrame, BmpHead, 0)
 
-        DefInstance.Size = New System.Drawing.Size(FrameFormat.width + 8, FrameFormat.height + 34)
-        DefInstance.Show()
+            DefInstance.Size = New System.Drawing.Size(FrameFormat.width + 8, FrameFormat.height + 34)
+            DefInstance.Show()
 
-        ' Release DC.
-        gg.ReleaseHdc(myArgs)
+        Finally
+            ' Release DC.
+            gg.ReleaseHdc(myArgs)
+            gg.Dispose()
+        End Try
 
     End Sub
 End Class

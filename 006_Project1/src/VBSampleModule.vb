@@ -69,8 +69,8 @@ Module VBSampleModule
         Form1.DefInstance.LabelFrameCount.Text = Str(FrameCount)
 
         ' i starts at 0, so the loop sets bytes 0 through FrameCount - 1 of pData, writing into
-        ' the frame buffer in place.
-        While (i < FrameCount)
+        ' the frame buffer in place, and stops at the end of its dataLength bytes.
+        While (i < FrameCount) AndAlso (i < dataLength)
             ' Set values
             Marshal.WriteByte(pData, i, desiredValue)
             i = i + 1

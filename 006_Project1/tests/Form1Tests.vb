@@ -38,6 +38,20 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub TheCallbackMarksNoMoreThanTheFramesBytes()
+        FrameCount = 20
+        Dim frame As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(32)
+        For i = 0 To 31
+            Runtime.InteropServices.Marshal.WriteByte(frame, i, 0)
+        Next
+        PreviewCallback(0, frame, 16, 0)
+        Assert.Equal(" 21", form.LabelFrameCount.Text)
+        Assert.Equal(CByte(&HFF), Runtime.InteropServices.Marshal.ReadByte(frame, 15))
+        Assert.Equal(CByte(0), Runtime.InteropServices.Marshal.ReadByte(frame, 16))
+        Runtime.InteropServices.Marshal.FreeHGlobal(frame)
+    End Sub
+
+    <Fact>
     Public Sub SnapShowsTheCamerasFrameInTheDialog()
         Dim format As LUCAM_FRAME_FORMAT
         format.width = 320 : format.height = 240 : format.xOffset = 480 : format.yOffset = 100
