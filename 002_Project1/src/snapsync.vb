@@ -111,21 +111,24 @@ Friend Class Form1
                 MsgBox("Error taking synchronous snapshots. Lumenera error is " & LucamGetLastError() & ".")
             End If
 
-            ' Disable only when enabling returned a handle.
-            ret = LucamDisableSynchronousSnapshots(SyncHandle)
+            ' Disable only when enabling returned a handle. ret keeps the snapshot's result.
+            LucamDisableSynchronousSnapshots(SyncHandle)
         End If
 
-        'Copy the image data from the frame buffer into our dummy thread managed array
-        Marshal.Copy(FrameBufPtrArray(0), MyFrame, 0, numbytes)
-        Marshal.Copy(FrameBufPtrArray(1), MyFrame2, 0, numbytes)
+        ' The frames are copied and converted only when the snapshot was taken.
+        If SyncHandle <> 0 And ret > 0 Then
+            'Copy the image data from the frame buffer into our dummy thread managed array
+            Marshal.Copy(FrameBufPtrArray(0), MyFrame, 0, numbytes)
+            Marshal.Copy(FrameBufPtrArray(1), MyFrame2, 0, numbytes)
 
-        'Color conversions
-        conversion.CorrectionMatrix = LUCAM_CM_FLUORESCENT
-        conversion.DemosaicMethod = LUCAM_DM_HIGHER_QUALITY
+            'Color conversions
+            conversion.CorrectionMatrix = LUCAM_CM_FLUORESCENT
+            conversion.DemosaicMethod = LUCAM_DM_HIGHER_QUALITY
 
-        'Color conversions using raw buffer
-        ret = LucamConvertFrameToRgb24(MyCam, BitmapFrame, MyFrame, snap.format.width, snap.format.height, snap.format.pixelFormat, conversion)
-        ret = LucamConvertFrameToRgb24(nCams, BitmapFrame2, MyFrame2, snap2.format.width, snap2.format.height, snap2.format.pixelFormat, conversion)
+            'Color conversions using raw buffer
+            ret = LucamConvertFrameToRgb24(MyCam, BitmapFrame, MyFrame, snap.format.width, snap.format.height, snap.format.pixelFormat, conversion)
+            ret = LucamConvertFrameToRgb24(nCams, BitmapFrame2, MyFrame2, snap2.format.width, snap2.format.height, snap2.format.pixelFormat, conversion)
+        End If
 
         'Free up unmanaged memory
         Marshal.FreeHGlobal(FrameBufPtrArray(0))
