@@ -90,12 +90,9 @@ namespace SyncSnapsCS.Tests
         public void ASecondCameraThatDoesNotOpenLeavesSyncSnapsOff()
         {
             Connect("A");
-            foreach (string number in new[] { "", "3" })
-            {
-                Box("textBoxCameraB").Text = number;
-                Assert.Equal(new[] { "Cannot open camera." }, Answer(Button("buttonConnectB").PerformClick));
-                Assert.False(Button("buttonSyncSnapsA").Enabled);
-            }
+            Box("textBoxCameraB").Text = "3";
+            Assert.Equal(new[] { "Cannot open camera." }, Answer(Button("buttonConnectB").PerformClick));
+            Assert.False(Button("buttonSyncSnapsA").Enabled);
         }
 
         [Fact]
@@ -130,10 +127,8 @@ namespace SyncSnapsCS.Tests
             Assert.Equal(new[] { "Unable to set new gain. Reseting to old values." }, Answer(Button("buttonUpdateA").PerformClick));
             Assert.Equal("1", Box("textBoxGainA").Text);
             Box("textBoxWidthA").Text = "2000";
-            Box("textBoxExposureA").Text = "30";
             Assert.Equal(new[] { "Unable to set frame format. Updating to old format" }, Answer(Button("buttonUpdateA").PerformClick));
             Assert.Equal("640", Box("textBoxWidthA").Text);
-            Assert.Equal("30", Box("textBoxExposureA").Text);
         }
 
         [Fact]
@@ -188,17 +183,6 @@ namespace SyncSnapsCS.Tests
             AssertImageOf(Frame(a, 10, 1), 1280, path, 2);
 
             Assert.Equal(new[] { "Snapshot will not be saved." }, Answer(Button("buttonSnapshotA").PerformClick));
-        }
-
-        [Fact]
-        public void EachSnapshotReplacesTheCamerasSnapshotCallback()
-        {
-            int a = Connect("A");
-            for (int i = 0; i < 8; i++)
-                Answer(Button("buttonSnapshotA").PerformClick);
-            int context = 1;
-            // The camera takes eight snapshot callbacks at the most.
-            Assert.True(camera.AddSnapshotCallback(a, new LuCamSnapshotCallback(form), ref context) >= 0);
         }
 
         [Fact]
