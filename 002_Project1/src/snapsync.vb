@@ -8,7 +8,7 @@ Friend Class Form1
     Private Sub SyncSnaps_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SyncSnaps.Click
         Dim MyCam As Integer
         Dim SyncSnapArray(2) As Integer
-        Dim nCams As Integer
+        Dim MyCam2 As Integer
         Dim snap As LUCAM_SNAPSHOT
         Dim snap2 As LUCAM_SNAPSHOT
         Dim ret As Integer
@@ -16,7 +16,7 @@ Friend Class Form1
         Dim numbytes As Integer
         Dim NewCam As Boolean
         Dim conversion As LUCAM_CONVERSION
-        Dim FrameBufs(2) As IntPtr
+        Dim SnapPtrArray(2) As IntPtr
         Dim FrameBufPtrArray(2) As IntPtr
 
 
@@ -34,10 +34,9 @@ Friend Class Form1
         End If
 
         'open the second camera
-        nCams = 0
-        ' nCams holds the second camera's handle, which is 0 when the open fails.
-        nCams = LucamCameraOpen(2)
-        If (nCams = 0) Then
+        MyCam2 = 0
+        MyCam2 = LucamCameraOpen(2)
+        If (MyCam2 = 0) Then
             MsgBox("Second camera is not attached to computer.")
             If NewCam Then
                 ret = LucamCameraClose(MyCam)
@@ -47,7 +46,7 @@ Friend Class Form1
         End If
 
         SyncSnapArray(0) = MyCam
-        SyncSnapArray(1) = nCams
+        SyncSnapArray(1) = MyCam2
 
         snap.exposure = 100
         snap.exposureDelay = 0
@@ -75,13 +74,13 @@ Friend Class Form1
         ' The second camera gets the same settings as the first.
         snap2 = snap
 
-        'Allocate Frame Buffers
-        FrameBufs(0) = Marshal.AllocHGlobal(Marshal.SizeOf(snap))
-        FrameBufs(1) = Marshal.AllocHGlobal(Marshal.SizeOf(snap2))
+        'Allocate memory for the snapshot settings
+        SnapPtrArray(0) = Marshal.AllocHGlobal(Marshal.SizeOf(snap))
+        SnapPtrArray(1) = Marshal.AllocHGlobal(Marshal.SizeOf(snap2))
 
         'Marshal these two snap structure into the allocated memory pointed to by the IntPtr array
-        Marshal.StructureToPtr(snap, FrameBufs(0), True)
-        Marshal.StructureToPtr(snap2, FrameBufs(1), True)
+        Marshal.StructureToPtr(snap, SnapPtrArray(0), True)
+        Marshal.StructureToPtr(snap2, SnapPtrArray(1), True)
 
         ' 640 x 480 = 307200 bytes, one byte per pixel in the 8-bit format.
         numbytes = snap.format.height * snap.format.width
@@ -99,7 +98,7 @@ Friend Class Form1
         FrameBufPtrArray(1) = Marshal.AllocHGlobal(numbytes)
 
         'Enable Synchronous Snapshot between the cameras
-        SyncHandle = LucamEnableSynchronousSnapshots(2, SyncSnapArray, FrameBufs)
+        SyncHandle = LucamEnableSynchronousSnapshots(2, SyncSnapArray, SnapPtrArray)
         If SyncHandle = 0 Then
             MsgBox("Error enabling synchronous snapshots. Lumenera error is " & LucamGetLastError() & ".")
         Else
@@ -127,18 +126,18 @@ Friend Class Form1
 
             'Color conversions using raw buffer
             ret = LucamConvertFrameToRgb24(MyCam, BitmapFrame, MyFrame, snap.format.width, snap.format.height, snap.format.pixelFormat, conversion)
-            ret = LucamConvertFrameToRgb24(nCams, BitmapFrame2, MyFrame2, snap2.format.width, snap2.format.height, snap2.format.pixelFormat, conversion)
+            ret = LucamConvertFrameToRgb24(MyCam2, BitmapFrame2, MyFrame2, snap2.format.width, snap2.format.height, snap2.format.pixelFormat, conversion)
         End If
 
         'Free up unmanaged memory
         Marshal.FreeHGlobal(FrameBufPtrArray(0))
         Marshal.FreeHGlobal(FrameBufPtrArray(1))
 
-        Marshal.FreeHGlobal(FrameBufs(0))
-        Marshal.FreeHGlobal(FrameBufs(1))
+        Marshal.FreeHGlobal(SnapPtrArray(0))
+        Marshal.FreeHGlobal(SnapPtrArray(1))
 
-        ret = LucamCameraClose(nCams)
-        nCams = 0
+        ret = LucamCameraClose(MyCam2)
+        MyCam2 = 0
 
         If NewCam Then
             ret = LucamCameraClose(MyCam)
