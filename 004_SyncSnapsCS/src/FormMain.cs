@@ -160,10 +160,10 @@ namespace SyncSnapsCS
 			// from a timer thread needs a live window handle.
 			if ((Previewing[0] == true) && (this.Visible == true))
 			{
-				UpateFormCtrl updatePreviewLum;
+				UpdateFormCtrl updatePreviewLum;
 				object[] frameData;
 
-				updatePreviewLum = new UpateFormCtrl(SetStreamingPreviewA);
+				updatePreviewLum = new UpdateFormCtrl(SetStreamingPreviewA);
 				frameData = new object[2];
 
 				// The values are copied into a new array on the timer thread, then passed to the
@@ -185,10 +185,10 @@ namespace SyncSnapsCS
 		{
 			if ((Previewing[1] == true) && (this.Visible == true))
 			{
-				UpateFormCtrl updatePreviewLum;
+				UpdateFormCtrl updatePreviewLum;
 				object[] frameData;
 
-				updatePreviewLum = new UpateFormCtrl(SetStreamingPreviewB);
+				updatePreviewLum = new UpdateFormCtrl(SetStreamingPreviewB);
 				frameData = new object[2];
 
 				frameData[0] = streamingLum[1];
@@ -2142,7 +2142,6 @@ namespace SyncSnapsCS
 			int iFrameBuffSize;
 			int iFrameInd;
 			int[] pFrameBuffers;
-			int[] phCams;
 			IntPtr[] hFrame;
 			IntPtr hFrameRgb=IntPtr.Zero;
 			LUCAM_CONVERSION_COM conversion;

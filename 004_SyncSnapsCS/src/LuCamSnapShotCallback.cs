@@ -23,9 +23,8 @@ namespace SyncSnapsCS
             byte* pbuf = (byte*)pData.ToPointer();
 
             IntPtr pCtxt = (IntPtr)context;
-            bool* pCtxtB = (bool*)pCtxt.ToPointer();
             // Any nonzero byte at the context address selects camera A; zero selects B.
-            bool isA = *(sbyte*)pCtxtB != 0;
+            bool isA = *(sbyte*)pCtxt.ToPointer() != 0;
 
 
             for (int i = 0; i < len; i++)

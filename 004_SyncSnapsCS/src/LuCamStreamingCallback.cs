@@ -22,9 +22,8 @@ namespace SyncSnapsCS
             // The context points to a flag that tells camera A from camera B.
 
             IntPtr pContext = (IntPtr)context;
-            bool* pCtxt = (bool*)pContext.ToPointer();
             // The flag byte is read directly, so any nonzero value selects camera A.
-            bool isA = *(sbyte*)pCtxt != 0;
+            bool isA = *(sbyte*)pContext.ToPointer() != 0;
 
             // sum is a gross average of luminance.
 

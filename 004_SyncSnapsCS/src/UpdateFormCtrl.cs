@@ -4,5 +4,5 @@ using System.Windows.Forms;
 namespace SyncSnapsCS
 {
     // Allows child thread to update parent when snapshot or streaming callback is received.
-    public delegate void UpateFormCtrl(long lum, long lCount);   
+    public delegate void UpdateFormCtrl(long lum, long lCount);   
 }
