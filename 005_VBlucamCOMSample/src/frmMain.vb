@@ -50,17 +50,17 @@ Public Class frmMain
     End Sub
 
     Private Sub cmdStartPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStartPreview.Click
-        Dim gain As Single
-        Dim detectedFreq As Integer
+        Dim exposure As Single
+        Dim flags As Integer
         If isCameraOpened = True Then
             ' The preview draws into the panel through its window handle.
             handleWindow = pnlPreview.Handle
             apiObj.StreamVideoControl(camHandle, LUCAMAPICOMLib.LUCAM_STREAMING_MODE.LUCAM_WINDOWED_MODE, handleWindow.ToInt32)
 
-            apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, gain, detectedFreq)
+            apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, exposure, flags)
             ' Scaled by 100 to match the slider's hundredths, so 12.5 becomes 1250.
-            TrackBarExposure.Value = CInt(gain * 100)
-            txtExposure.Text = gain.ToString
+            TrackBarExposure.Value = CInt(exposure * 100)
+            txtExposure.Text = exposure.ToString
         Else
             MsgBox("Camera not opened.")
         End If
@@ -78,19 +78,19 @@ Public Class frmMain
 
     Private Sub TrackBarExposure_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBarExposure.Scroll
         If isCameraOpened = True Then
-            Dim detectedFreq As Integer
-            Dim gain As Single
+            Dim flags As Integer
+            Dim exposure As Single
             ' The slider holds exposure in hundredths, so a value of 1250 becomes 12.5.
-            gain = TrackBarExposure.Value / 100.0F
+            exposure = TrackBarExposure.Value / 100.0F
 
-            If apiObj.SetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, gain, 0) = False Then
+            If apiObj.SetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, exposure, 0) = False Then
                 MsgBox("Could not set property.")
             End If
             ' Reading the value back keeps the slider and text box in step with what the camera
             ' reports after the set.
-            apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, gain, detectedFreq)
-            TrackBarExposure.Value = CInt(gain * 100)
-            txtExposure.Text = gain.ToString
+            apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, exposure, flags)
+            TrackBarExposure.Value = CInt(exposure * 100)
+            txtExposure.Text = exposure.ToString
         Else
             MsgBox("Camera not opened.")
         End If
@@ -119,7 +119,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub cmdTakeImage_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTakeImage.Click
+    Private Sub cmdTakeImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTakeImage.Click
         If isCameraOpened = True Then
             Dim bufferSize, lucamHeight, lucamWidth As Integer
             Dim filePath As String 'Holds the selected path to save the file.
@@ -211,47 +211,46 @@ Public Class frmMain
             Dim snapShot As LUCAMAPICOMLib.LUCAM_SNAPSHOT_COM
             Dim bufferSize As Integer
             Dim filePath As String 'Holds the selected path to save the file.
-            Dim returnData As Int64
-            Dim gain As Single
+            Dim flags As Int64
+            Dim frameRate As Single
             Dim frameBuffer As IntPtr
             Dim frameRgb24Buffer As IntPtr
             Dim conversionParams As LUCAMAPICOMLib.LUCAM_CONVERSION_COM
 
-            ' GetFormat fills the snapshot's format. The frame rate output lands in gain and is
-            ' not used further.
-            If apiObj.GetFormat(camHandle, snapShot.format, gain) = False Then
+            ' GetFormat fills the snapshot's format. The frame rate is not used further.
+            If apiObj.GetFormat(camHandle, snapShot.format, frameRate) = False Then
                 MsgBox("Error getting camera format.")
                 Return
             End If
 
-            ' returnData receives the property flags and is reused by each read below. Any failed
-            ' read aborts the snapshot before memory is allocated.
-            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, snapShot.exposure, returnData) = False) Then
+            ' Each read below reuses flags. Any failed read aborts the snapshot before memory is
+            ' allocated.
+            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_EXPOSURE, snapShot.exposure, flags) = False) Then
                 MsgBox("Error getting exposure.")
                 Return
             End If
 
-            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_GLOBAL_GAIN, snapShot.globalGain, returnData) = False) Then
+            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_GLOBAL_GAIN, snapShot.globalGain, flags) = False) Then
                 MsgBox("Error getting gain.")
                 Return
             End If
 
-            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_RED, snapShot.gainRed_Mag, returnData) = False) Then
+            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_RED, snapShot.gainRed_Mag, flags) = False) Then
                 MsgBox("Error getting red gain.")
                 Return
             End If
 
-            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_GREEN1, snapShot.gainGrn1_Yel1, returnData) = False) Then
+            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_GREEN1, snapShot.gainGrn1_Yel1, flags) = False) Then
                 MsgBox("Error getting green 1 gain.")
                 Return
             End If
 
-            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_GREEN2, snapShot.gainGrn2_Yel2, returnData) = False) Then
+            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_GREEN2, snapShot.gainGrn2_Yel2, flags) = False) Then
                 MsgBox("Error getting green 2 gain.")
                 Return
             End If
 
-            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_BLUE, snapShot.gainBlue_Cyan, returnData) = False) Then
+            If (apiObj.GetProperty(camHandle, LUCAMAPICOMLib.LUCAM_PROPERTY.LUCAM_PROP_COLOR_GAIN_BLUE, snapShot.gainBlue_Cyan, flags) = False) Then
                 MsgBox("Error getting blue gain.")
                 Return
             End If
