@@ -40,7 +40,7 @@ Partial Friend Class DialogCaptured
     Private Sub PictureCaptured_Paint()
 
         Dim gg As Graphics = Me.CreateGraphics()
-        Dim myArgs As IntPtr = gg.GetHdc()
+        Dim hDC As IntPtr = gg.GetHdc()
         Dim BmpHead As LuCamApi.BITMAPINFOHEADER
 
         BmpHead.biBitCount = 24  ' Set the color depth
@@ -58,14 +58,14 @@ Partial Friend Class DialogCaptured
         BmpHead.biXPelsPerMeter = 0
         BmpHead.biYPelsPerMeter = 0
 
-        Ret = LuCamApi.SetDIBitsToDevice(myArgs, 0, 0, FrameFormat.width, FrameFormat.height, 0, 0, 0, FrameFormat.height, Globals_Renamed.BitmapFrame, BmpHead, 0)
+        Ret = LuCamApi.SetDIBitsToDevice(hDC, 0, 0, FrameFormat.width, FrameFormat.height, 0, 0, 0, FrameFormat.height, Globals_Renamed.BitmapFrame, BmpHead, 0)
 
         ' The outer size adds room for the border and caption, e.g. 640 x 480 becomes 648 x 514.
         DefInstance.Size = New System.Drawing.Size(FrameFormat.width + 8, FrameFormat.height + 34)
         DefInstance.Show()
 
         ' Release DC.
-        gg.ReleaseHdc(myArgs)
+        gg.ReleaseHdc(hDC)
 
     End Sub
 #End Region 
@@ -96,7 +96,7 @@ Partial Friend Class DialogCaptured
 
     Private Sub DialogCaptured_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim gg As Graphics = Me.CreateGraphics()
-        Dim myArgs As IntPtr = gg.GetHdc()
+        Dim hDC As IntPtr = gg.GetHdc()
         Dim BmpHead As LuCamApi.BITMAPINFOHEADER
         Try
 
@@ -112,14 +112,14 @@ Partial Friend Class DialogCaptured
             BmpHead.biXPelsPerMeter = 0
             BmpHead.biYPelsPerMeter = 0
 
-            Ret = LuCamApi.SetDIBitsToDevice(myArgs, 0, 0, FrameFormat.width, FrameFormat.height, 0, 0, 0, FrameFormat.height, Globals_Renamed.BitmapFrame, BmpHead, 0)
+            Ret = LuCamApi.SetDIBitsToDevice(hDC, 0, 0, FrameFormat.width, FrameFormat.height, 0, 0, 0, FrameFormat.height, Globals_Renamed.BitmapFrame, BmpHead, 0)
 
             DefInstance.Size = New System.Drawing.Size(FrameFormat.width + 8, FrameFormat.height + 34)
             DefInstance.Show()
 
         Finally
             ' Release DC.
-            gg.ReleaseHdc(myArgs)
+            gg.ReleaseHdc(hDC)
             gg.Dispose()
         End Try
 
